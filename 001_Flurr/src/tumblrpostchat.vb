@@ -30,10 +30,10 @@ Public Class tumblrPostChat
             Throw New ArgumentNullException
         Else
             If chat.title IsNot Nothing AndAlso chat.title <> "" Then
-                strBuilder.Append("&title=" & System.Net.WebUtility.UrlEncode(chat.title))
+                strBuilder.Append("&title=" & chat.title)
             End If
             If chat.conversation IsNot Nothing AndAlso chat.conversation <> "" Then
-                strBuilder.Append("&conversation=" & System.Net.WebUtility.UrlEncode(chat.conversation))
+                strBuilder.Append("&conversation=" & chat.conversation)
             End If
         End If
 

@@ -29,7 +29,7 @@ Public Class tumblrPostIt
         ' exception text.
         postIt = New tumblrStatus
 
-        Dim request As HttpWebRequest = DirectCast(HttpWebRequest.Create("https://www.tumblr.com/api/write"), HttpWebRequest)
+        Dim request As HttpWebRequest = DirectCast(HttpWebRequest.Create(My.Settings.apiURL), HttpWebRequest)
 
         If tumblrProxy.useProxy Then
             Try

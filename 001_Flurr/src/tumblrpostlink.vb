@@ -32,13 +32,13 @@ Public Class tumblrPostLink
         Else
             If link.title IsNot Nothing AndAlso link.title <> "" Then
                 ' The title goes to the server under the key name, not title.
-                strBuilder.Append("&name=" & System.Net.WebUtility.UrlEncode(link.title))
+                strBuilder.Append("&name=" & link.title)
             End If
             If link.url IsNot Nothing AndAlso link.url <> "" Then
                 strBuilder.Append("&url=" & System.Net.WebUtility.UrlEncode(link.url))
             End If
             If link.description IsNot Nothing AndAlso link.description <> "" Then
-                strBuilder.Append("&description=" & System.Net.WebUtility.UrlEncode(link.description))
+                strBuilder.Append("&description=" & link.description)
             End If
         End If
 

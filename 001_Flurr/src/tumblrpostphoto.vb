@@ -31,10 +31,10 @@ Public Class tumblrPostPhoto
                 ' source wins: when both are set, only source is sent and data is dropped.
                 strBuilder.Append("&source=" & System.Net.WebUtility.UrlEncode(photo.source))
             ElseIf photo.data IsNot Nothing AndAlso photo.data <> "" Then
-                strBuilder.Append("&data=" & System.Net.WebUtility.UrlEncode(photo.data))
+                strBuilder.Append("&data=" & photo.data)
             End If
             If photo.caption IsNot Nothing AndAlso photo.caption <> "" Then
-                strBuilder.Append("&caption=" & System.Net.WebUtility.UrlEncode(photo.caption))
+                strBuilder.Append("&caption=" & photo.caption)
             End If
             If photo.link IsNot Nothing AndAlso photo.link <> "" Then
                 ' The link field is sent under the key click-through-url.

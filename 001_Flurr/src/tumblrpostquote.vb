@@ -30,10 +30,10 @@ Public Class tumblrPostQuote
             Throw New ArgumentNullException
         Else
             If quote.quote IsNot Nothing AndAlso quote.quote <> "" Then
-                strBuilder.Append("&quote=" & System.Net.WebUtility.UrlEncode(quote.quote))
+                strBuilder.Append("&quote=" & quote.quote)
             End If
             If quote.source IsNot Nothing AndAlso quote.source <> "" Then
-                strBuilder.Append("&source=" & System.Net.WebUtility.UrlEncode(quote.source))
+                strBuilder.Append("&source=" & quote.source)
             End If
         End If
 

@@ -29,10 +29,10 @@ Public Class tumblrPostText
         ' before any request is made.
         If (text.title IsNot Nothing AndAlso text.title <> "") OrElse (text.body IsNot Nothing AndAlso text.body <> "") Then
             If text.title IsNot Nothing AndAlso text.title <> "" Then
-                strBuilder.Append("&title=" & System.Net.WebUtility.UrlEncode(text.title))
+                strBuilder.Append("&title=" & text.title)
             End If
             If text.body IsNot Nothing AndAlso text.body <> "" Then
-                strBuilder.Append("&body=" & System.Net.WebUtility.UrlEncode(text.body))
+                strBuilder.Append("&body=" & text.body)
             End If
         Else
             Throw New ArgumentNullException

@@ -33,7 +33,7 @@ Public Class tumblrPostVideo
                 strBuilder.Append("&embed=" & System.Net.WebUtility.UrlEncode(video.embed))
             End If
             If video.caption IsNot Nothing AndAlso video.caption <> "" Then
-                strBuilder.Append("&caption=" & System.Net.WebUtility.UrlEncode(video.caption))
+                strBuilder.Append("&caption=" & video.caption)
             End If
         End If
 

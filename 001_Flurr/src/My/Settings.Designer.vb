@@ -38,6 +38,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://www.tumblr.com/api/write")> _
+        Public ReadOnly Property apiURL() As String
+            Get
+                Return CType(Me("apiURL"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
