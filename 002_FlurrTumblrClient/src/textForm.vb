@@ -34,7 +34,13 @@ Partial Public Class textForm
             ' Retrieve the delegate. 
             Dim dlgt As tumblrPostText.aPostText = CType(ar.AsyncState, tumblrPostText.aPostText)
             ' Call EndInvoke to get the return value from the delegate.                    
-            Dim result As tumblrStatus = dlgt.EndInvoke(ar)
+            Dim result As New tumblrStatus
+            Try
+                result = dlgt.EndInvoke(ar)
+            Catch ex As ArgumentNullException
+                ' postText throws when both title and post are empty; shown below like any error.
+                result.message = "Write a title or a post first."
+            End Try
 
             ' 201 is HTTP Created; any other code, even another 2xx, is shown as an error.
             If result.code <> 201 Then
@@ -60,6 +66,24 @@ Partial Public Class textForm
 #End Region
 
 #Region "Button Click Handlers"
+
+    Private Sub createButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim post As New tumblrTextPost
+        post.email = acct.email
+        post.password = acct.password
+        post.group = acct.group
+        post.title = titleTextBox.Text
+        post.body = postTextBox.Text
+        post.tags = tagsTextBox.Text
+        post.isPrivate = privatePostCheckBox.Checked
+        tumblrData = New tumblrPostText
+        createButton.Text = "Posting..."
+        cancelButton.Enabled = False
+        createButton.Enabled = False
+        ' CallbackMethod takes the delegate back from the async state to call EndInvoke.
+        Dim dlgt As New tumblrPostText.aPostText(AddressOf tumblrData.postText)
+        dlgt.BeginInvoke(post, AddressOf CallbackMethod, dlgt)
+    End Sub
 
     Private Sub cancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelButton.Click
         If MsgBox("Cancel editing this post? All unpublished changes will be lost.", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
