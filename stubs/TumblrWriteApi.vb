@@ -34,9 +34,10 @@ Module TumblrWriteApi
     ''' <summary>Returns the status code for a request, and sets reply to the body to send.</summary>
     Private Function answer(ByVal request As HttpListenerRequest, ByVal email As String, ByVal password As String, ByRef reply As String) As Integer
         If request.HttpMethod <> "POST" OrElse request.Url.AbsolutePath <> "/api/write" Then Return 404
-        Dim body As New MemoryStream
-        request.InputStream.CopyTo(body)
-        Dim form As NameValueCollection = HttpUtility.ParseQueryString(Encoding.UTF8.GetString(body.ToArray()), Encoding.UTF8)
+        Dim stream As New MemoryStream
+        request.InputStream.CopyTo(stream)
+        Dim body() As Byte = stream.ToArray()
+        Dim form As NameValueCollection = HttpUtility.ParseQueryString(Encoding.UTF8.GetString(body), Encoding.UTF8)
         If form("email") <> email OrElse form("password") <> password Then Return 403
         If accountActions.Contains(form("action")) Then Return 200
         Dim keys() As String = Nothing
@@ -48,7 +49,7 @@ Module TumblrWriteApi
         For Each key As String In form.AllKeys.Except(printedFirst)
             If key = "data" Then
                 ' Latin-1 gives one character a byte, so the length counts the bytes of the file.
-                line &= " data=" & HttpUtility.ParseQueryString(latin1.GetString(body.ToArray()), latin1)("data").Length & " bytes"
+                line &= " data=" & HttpUtility.ParseQueryString(latin1.GetString(body), latin1)("data").Length & " bytes"
             Else
                 line &= " " & key & "=" & shown(form(key))
             End If
