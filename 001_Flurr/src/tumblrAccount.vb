@@ -94,7 +94,9 @@ Public Class tumblrAccount
         End Set
         Get
             ' Parses the stored text back with the current culture, so text set through
-            ' strDateOfPost must be in a form that culture reads.
+            ' strDateOfPost must be in a form that culture reads. No date (unset or future) reads
+            ' as DateTime.MinValue.
+            If strDate.Length = 0 Then Return DateTime.MinValue
             Return Convert.ToDateTime(strDate)
         End Get
     End Property

@@ -10,8 +10,8 @@ Public Class tumblrAuth : Inherits tumblrPostIt
 
     Public Function authenticate(ByVal account As tumblrAccount) As tumblrStatus
         Dim encoding As Encoder = System.Text.Encoding.UTF8.GetEncoder 'Creating encoder
-        Dim strPost As String = "email=" & account.email 'User's email
-        strPost &= "&password=" & account.password 'User's password
+        Dim strPost As String = "email=" & System.Net.WebUtility.UrlEncode(account.email) 'User's email
+        strPost &= "&password=" & System.Net.WebUtility.UrlEncode(account.password) 'User's password
         strPost &= "&action=authenticate" 'Your action that you want to do with Tumblr account
         strPost &= "&generator=" & strGenerator 'The name of your application
         Dim chPost() As Char = strPost.ToCharArray

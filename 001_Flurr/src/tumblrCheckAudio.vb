@@ -9,8 +9,8 @@ Public Class tumblrCheckAudio : Inherits tumblrPostIt
     Public strGenerator As String = "Flurr"
     Public Function checkAudio(ByVal account As tumblrAccount) As tumblrStatus
         Dim encoding As Encoder = System.Text.Encoding.UTF8.GetEncoder 'Creating encoder
-        Dim strPost As String = "email=" & account.email 'User's email
-        strPost &= "&password=" & account.password 'User's password
+        Dim strPost As String = "email=" & System.Net.WebUtility.UrlEncode(account.email) 'User's email
+        strPost &= "&password=" & System.Net.WebUtility.UrlEncode(account.password) 'User's password
         ' This matches authenticate except for the action name.
         strPost &= "&action=check-audio" 'Your action that you want to do with Tumblr account
         strPost &= "&generator=" & strGenerator 'The name of your application

@@ -77,6 +77,8 @@ Public Class tumblrPostIt
             postIt.message = Convert.ToString(ex.Message)
         Catch ex As WebException
             postIt.message = Convert.ToString(ex.Message)
+            ' An error status comes with its response, which holds the connection until closed.
+            If ex.Response IsNot Nothing Then ex.Response.Close()
         Catch ex As Exception
             postIt.message = Convert.ToString(ex.Message)
         Finally

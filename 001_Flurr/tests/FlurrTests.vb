@@ -17,8 +17,8 @@ Public Class FlurrTests
     End Sub
 
     Private Shared Function signIn(Of T As tumblrAccount)(ByVal post As T) As T
-        post.email = "ann@example.com"
-        post.password = "secret"
+        post.email = "ann+tea@example.com"
+        post.password = "s&c=r+t 1%"
         Return post
     End Function
 
@@ -29,8 +29,8 @@ Public Class FlurrTests
     Private Function sentPost(ByVal type As String) As NameValueCollection
         Dim fields As NameValueCollection = Assert.Single(server.requests).fields
         Assert.Equal(type, fields("type"))
-        Assert.Equal("ann@example.com", fields("email"))
-        Assert.Equal("secret", fields("password"))
+        Assert.Equal("ann+tea@example.com", fields("email"))
+        Assert.Equal("s&c=r+t 1%", fields("password"))
         Assert.Equal("Flurr", fields("generator"))
         Return fields
     End Function
@@ -146,11 +146,11 @@ Public Class FlurrTests
     <Fact>
     Public Sub postudioSendsExternalUrlAsEmbed()
         Dim audio As tumblrAudioPost = signIn(New tumblrAudioPost)
-        audio.externalURL = "http://example.com/song.mp3"
+        audio.externalURL = "http://example.com/song.mp3?id=7&k=2"
         audio.caption = "Rock & roll"
         Assert.Equal(201, New tumblrPostAudio().postudio(audio).code)
         Dim fields As NameValueCollection = sentPost("audio")
-        Assert.Equal("http://example.com/song.mp3", fields("embed"))
+        Assert.Equal("http://example.com/song.mp3?id=7&k=2", fields("embed"))
         Assert.Equal("Rock & roll", fields("caption"))
     End Sub
 
@@ -255,12 +255,12 @@ Public Class FlurrTests
                 post.group = "side.example.com"
                 post.dateOfPost = New DateTime(2020, 5, 6, 17, 8, 9)
                 post.isPrivate = True
-                post.tags = "tea, cake"
+                post.tags = "tea & cake, crème"
             End Sub)
             Assert.Equal("side.example.com", fields("group"))
             Assert.Equal("2020-05-06 17:08:09", fields("date"))
             Assert.Equal("1", fields("private"))
-            Assert.Equal("tea, cake", fields("tags"))
+            Assert.Equal("tea & cake, crème", fields("tags"))
         Next
     End Sub
 
@@ -269,5 +269,8 @@ Public Class FlurrTests
         For Each fields As NameValueCollection In postEachType(Sub(post) post.dateOfPost = DateTime.Now.AddDays(1))
             Assert.Null(fields("date"))
         Next
+        Dim account As New tumblrAccount
+        account.dateOfPost = DateTime.Now.AddDays(1)
+        Assert.Equal(DateTime.MinValue, account.dateOfPost)
     End Sub
 End Class

@@ -42,8 +42,8 @@ Partial Public Class textForm
                 result.message = "Write a title or a post first."
             End Try
 
-            ' 201 is HTTP Created; any other code, even another 2xx, is shown as an error.
-            If result.code <> 201 Then
+            ' 200 and 201 are the success codes of tumblrStatus.codes; any other code is shown as an error.
+            If result.code <> tumblrStatus.codes.ok AndAlso result.code <> tumblrStatus.codes.created Then
                 'print error message.
                 MsgBox(result.message)
             Else
