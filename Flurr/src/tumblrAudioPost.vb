@@ -39,10 +39,10 @@ Public Class tumblrAudioPost : Inherits tumblrAccount
             If value.Length > 0 Then
                 If File.Exists(value) Then
                     Try
-                        Dim photo() As Byte = File.ReadAllBytes(value) 'Reading audio file
+                        Dim audio() As Byte = File.ReadAllBytes(value) 'Reading audio file
                         ' The whole file is read into memory. Each byte outside the safe set
                         ' becomes three characters.
-                        strData = HttpUtility.UrlEncode(photo)
+                        strData = HttpUtility.UrlEncode(audio)
                     Catch ex As Exception
                         Throw ex 'Throw error
                     End Try

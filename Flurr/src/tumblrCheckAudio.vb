@@ -8,7 +8,7 @@ Public Class tumblrCheckAudio : Inherits tumblrPostIt
     Public Delegate Function aCheckAudio(ByVal account As tumblrAccount) As tumblrStatus 'creating delegate
     Public strGenerator As String = "Flurr"
     Public Function checkAudio(ByVal account As tumblrAccount) As tumblrStatus
-        Dim encoding As Encoder = System.Text.Encoding.UTF8.GetEncoder 'Creating encoder
+        Dim encoder As Encoder = System.Text.Encoding.UTF8.GetEncoder 'Creating encoder
         Dim strPost As String = "email=" & System.Net.WebUtility.UrlEncode(account.email) 'User's email
         strPost &= "&password=" & System.Net.WebUtility.UrlEncode(account.password) 'User's password
         ' This matches authenticate except for the action name.
@@ -16,10 +16,10 @@ Public Class tumblrCheckAudio : Inherits tumblrPostIt
         strPost &= "&generator=" & strGenerator 'The name of your application
         Dim chPost() As Char = strPost.ToCharArray
         ' UTF-8 can need more bytes than there are characters. For example, "é" takes 2 bytes.
-        Dim booResult As Integer = encoding.GetByteCount(chPost, 0, chPost.Length, True) 'Returns how much bytes data requires
-        ' The array bound is the last index, so this gives exactly booResult bytes.
-        Dim data(booResult - 1) As Byte 'Creating byte array
-        Dim tmp As Integer = encoding.GetBytes(chPost, 0, chPost.Length, data, 0, True) 'Returns count of bytes that stored in data variable
+        Dim count As Integer = encoder.GetByteCount(chPost, 0, chPost.Length, True) 'Returns how much bytes data requires
+        ' The array bound is the last index, so this gives exactly count bytes.
+        Dim data(count - 1) As Byte 'Creating byte array
+        Dim tmp As Integer = encoder.GetBytes(chPost, 0, chPost.Length, data, 0, True) 'Returns count of bytes that stored in data variable
         Return postIt(data) 'Sending request
     End Function
 End Class

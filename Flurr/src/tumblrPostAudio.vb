@@ -12,7 +12,7 @@ Public Class tumblrPostAudio : Inherits tumblrPostIt
     ''' Builds an audio post from an external URL. The data property is never sent by this method.
     ''' </summary>
     Public Function postudio(ByVal audio As tumblrAudioPost) As tumblrStatus
-        Dim encoding As Encoder = System.Text.Encoding.UTF8.GetEncoder 'Creating encoder
+        Dim encoder As Encoder = System.Text.Encoding.UTF8.GetEncoder 'Creating encoder
         Dim strPost As String = "email=" & System.Net.WebUtility.UrlEncode(audio.email) 'User's email
         strPost &= "&password=" & System.Net.WebUtility.UrlEncode(audio.password) 'User's password
         ' The group is sent only when it is non-empty.
@@ -30,9 +30,9 @@ Public Class tumblrPostAudio : Inherits tumblrPostIt
         If audio.isPrivate Then strPost &= "&private=1" 'Boolean param that set post view to private (1 - private, 0 - public)
         If audio.tags.Length > 0 Then strPost &= "&tags=" & System.Net.WebUtility.UrlEncode(audio.tags) 'Tags
         Dim chPost() As Char = strPost.ToCharArray
-        Dim booResult As Integer = encoding.GetByteCount(chPost, 0, chPost.Length, True) 'Returns how much bytes data requires
-        Dim data(booResult - 1) As Byte 'Creating byte array
-        Dim tmp As Integer = encoding.GetBytes(chPost, 0, chPost.Length, data, 0, True) 'Returns count of bytes that stored in data variable
+        Dim count As Integer = encoder.GetByteCount(chPost, 0, chPost.Length, True) 'Returns how much bytes data requires
+        Dim data(count - 1) As Byte 'Creating byte array
+        Dim tmp As Integer = encoder.GetBytes(chPost, 0, chPost.Length, data, 0, True) 'Returns count of bytes that stored in data variable
         Return postIt(data) 'Sending request
     End Function
 End Class

@@ -38,10 +38,10 @@ Public Class tumblrVideoPost : Inherits tumblrAccount
             If value.Length > 0 Then
                 If File.Exists(value) Then
                     Try
-                        Dim photo() As Byte = File.ReadAllBytes(value) 'Reading video file
+                        Dim video() As Byte = File.ReadAllBytes(value) 'Reading video file
                         ' The whole video is read into memory, and each byte outside the safe set
                         ' becomes three characters.
-                        strData = HttpUtility.UrlEncode(photo)
+                        strData = HttpUtility.UrlEncode(video)
                     Catch ex As Exception
                         Throw ex 'Throw error
                     End Try
