@@ -21,7 +21,7 @@ Public Class tumblrAuth : Inherits tumblrPostIt
         ' A VB array bound is the last index, so count - 1 gives exactly count bytes.
         Dim data(count - 1) As Byte 'Creating byte array
         ' Passing True flushes the encoder, so the bytes written match the count taken above.
-        Dim tmp As Integer = encoder.GetBytes(chPost, 0, chPost.Length, data, 0, True) 'Returns count of bytes that stored in data variable
+        encoder.GetBytes(chPost, 0, chPost.Length, data, 0, True) 'Stores the bytes in data
         Return postIt(data) 'Sending request
     End Function
 End Class

@@ -19,7 +19,7 @@ Public Class tumblrCheckAudio : Inherits tumblrPostIt
         Dim count As Integer = encoder.GetByteCount(chPost, 0, chPost.Length, True) 'Returns how much bytes data requires
         ' The array bound is the last index, so this gives exactly count bytes.
         Dim data(count - 1) As Byte 'Creating byte array
-        Dim tmp As Integer = encoder.GetBytes(chPost, 0, chPost.Length, data, 0, True) 'Returns count of bytes that stored in data variable
+        encoder.GetBytes(chPost, 0, chPost.Length, data, 0, True) 'Stores the bytes in data
         Return postIt(data) 'Sending request
     End Function
 End Class

@@ -14,8 +14,7 @@ Public Class tumblrPostChat
     Public Function postChat(ByVal chat As tumblrChatPost) As tumblrStatus
         ' Fields are sent in a fixed order. group, strDateOfPost and tags are read through Length
         ' with no Nothing check, so pass an empty string to leave them out.
-        Dim encoding = System.Text.Encoding.UTF8
-        Dim encoder As System.Text.Encoder = encoding.GetEncoder
+        Dim encoder As System.Text.Encoder = System.Text.Encoding.UTF8.GetEncoder
         Dim strBuilder As New System.Text.StringBuilder()
         strBuilder.Append("email=" & System.Net.WebUtility.UrlEncode(chat.email))
         strBuilder.Append("&password=" & System.Net.WebUtility.UrlEncode(chat.password))
@@ -54,7 +53,7 @@ Public Class tumblrPostChat
         ' character count; "email=a%40b.c" is 13 characters and 13 bytes.
         Dim count As Integer = encoder.GetByteCount(data, 0, data.Length, True)
         Dim byteData(count - 1) As Byte
-        Dim bytes = encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
+        encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
 
         postChat = postIt(byteData)
     End Function

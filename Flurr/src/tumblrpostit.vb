@@ -43,7 +43,7 @@ Public Class tumblrPostIt
                 End If
                 request.Proxy = proxy
             Catch ex As Exception
-                postIt.message = Convert.ToString(ex.Message)
+                postIt.message = ex.Message
             End Try
         End If
 
@@ -72,15 +72,15 @@ Public Class tumblrPostIt
             postIt.message = response.StatusDescription
 
         Catch ex As ProtocolViolationException
-            postIt.message = Convert.ToString(ex.Message)
+            postIt.message = ex.Message
         Catch ex As NotSupportedException
-            postIt.message = Convert.ToString(ex.Message)
+            postIt.message = ex.Message
         Catch ex As WebException
-            postIt.message = Convert.ToString(ex.Message)
+            postIt.message = ex.Message
             ' An error status comes with its response, which holds the connection until closed.
             If ex.Response IsNot Nothing Then ex.Response.Close()
         Catch ex As Exception
-            postIt.message = Convert.ToString(ex.Message)
+            postIt.message = ex.Message
         Finally
             ' This runs on every path, so listeners also get failure statuses, after the response
             ' and stream are closed.

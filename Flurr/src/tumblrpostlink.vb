@@ -15,8 +15,7 @@ Public Class tumblrPostLink
     Public Function postLink(ByVal link As tumblrLinkPost) As tumblrStatus
         ' Same field order and rules as the other post types: group, strDateOfPost and tags must
         ' not be Nothing, and an empty string leaves them out.
-        Dim encoding = System.Text.Encoding.UTF8
-        Dim encoder As System.Text.Encoder = encoding.GetEncoder
+        Dim encoder As System.Text.Encoder = System.Text.Encoding.UTF8.GetEncoder
         Dim strBuilder As New System.Text.StringBuilder()
         strBuilder.Append("email=" & System.Net.WebUtility.UrlEncode(link.email))
         strBuilder.Append("&password=" & System.Net.WebUtility.UrlEncode(link.password))
@@ -59,7 +58,7 @@ Public Class tumblrPostLink
         ' count is the exact UTF-8 length, so byteData has no trailing zero bytes and postIt can
         ' use its Length as ContentLength.
         Dim byteData(count - 1) As Byte
-        Dim bytes = encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
+        encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
 
         postLink = postIt(byteData)
     End Function

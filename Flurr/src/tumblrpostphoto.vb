@@ -14,8 +14,7 @@ Public Class tumblrPostPhoto
     Public Function postPhoto(ByVal photo As tumblrPhotoPost) As tumblrStatus
         ' group, strDateOfPost and tags are read through Length with no Nothing check, so pass an
         ' empty string to omit them.
-        Dim encoding = System.Text.Encoding.UTF8
-        Dim encoder As System.Text.Encoder = encoding.GetEncoder
+        Dim encoder As System.Text.Encoder = System.Text.Encoding.UTF8.GetEncoder
         Dim strBuilder As New System.Text.StringBuilder()
         strBuilder.Append("email=" & System.Net.WebUtility.UrlEncode(photo.email))
         strBuilder.Append("&password=" & System.Net.WebUtility.UrlEncode(photo.password))
@@ -61,7 +60,7 @@ Public Class tumblrPostPhoto
         Dim byteData(count - 1) As Byte
         ' Keys and URL encoded values are all ASCII, so each character is one byte; "type=photo"
         ' becomes 10 bytes.
-        Dim bytes = encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
+        encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
 
         postPhoto = postIt(byteData)
     End Function

@@ -14,8 +14,7 @@ Public Class tumblrPostQuote
     Public Function postQuote(ByVal quote As tumblrQuotePost) As tumblrStatus
         ' Fields go out in the order they are appended. group, strDateOfPost and tags must not be
         ' Nothing, and an empty string omits them.
-        Dim encoding = System.Text.Encoding.UTF8
-        Dim encoder As System.Text.Encoder = encoding.GetEncoder
+        Dim encoder As System.Text.Encoder = System.Text.Encoding.UTF8.GetEncoder
         Dim strBuilder As New System.Text.StringBuilder()
         strBuilder.Append("email=" & System.Net.WebUtility.UrlEncode(quote.email))
         strBuilder.Append("&password=" & System.Net.WebUtility.UrlEncode(quote.password))
@@ -56,7 +55,7 @@ Public Class tumblrPostQuote
         Dim byteData(count - 1) As Byte
         ' count comes from the same encoder with flush True, so byteData is filled exactly with no
         ' trailing zero bytes.
-        Dim bytes = encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
+        encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
 
         postQuote = postIt(byteData)
     End Function

@@ -14,8 +14,7 @@ Public Class tumblrPostText
     Public Function postText(ByVal text As tumblrTextPost) As tumblrStatus
         ' group, strDateOfPost and tags are read through Length with no Nothing check; pass an
         ' empty string to omit them.
-        Dim encoding = System.Text.Encoding.UTF8
-        Dim encoder As System.Text.Encoder = encoding.GetEncoder
+        Dim encoder As System.Text.Encoder = System.Text.Encoding.UTF8.GetEncoder
         Dim strBuilder As New System.Text.StringBuilder()
         strBuilder.Append("email=" & System.Net.WebUtility.UrlEncode(text.email))
         strBuilder.Append("&password=" & System.Net.WebUtility.UrlEncode(text.password))
@@ -55,7 +54,7 @@ Public Class tumblrPostText
         ' "&private=1" is 10 bytes.
         Dim count As Integer = encoder.GetByteCount(data, 0, data.Length, True)
         Dim byteData(count - 1) As Byte
-        Dim bytes = encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
+        encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
 
         ' The returned status is the same object passed to tumblrEvent listeners.
         postText = postIt(byteData)

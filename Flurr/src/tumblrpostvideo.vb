@@ -14,8 +14,7 @@ Public Class tumblrPostVideo
     Public Function postVideo(ByVal video As tumblrVideoPost) As tumblrStatus
         ' group, strDateOfPost and tags must not be Nothing; an empty string leaves the field out
         ' of the body.
-        Dim encoding = System.Text.Encoding.UTF8
-        Dim encoder As System.Text.Encoder = encoding.GetEncoder
+        Dim encoder As System.Text.Encoder = System.Text.Encoding.UTF8.GetEncoder
         Dim strBuilder As New System.Text.StringBuilder()
         strBuilder.Append("email=" & System.Net.WebUtility.UrlEncode(video.email))
         strBuilder.Append("&password=" & System.Net.WebUtility.UrlEncode(video.password))
@@ -56,7 +55,7 @@ Public Class tumblrPostVideo
         ' The fixed keys plus a non-empty embed give at least 46 bytes, so count - 1 is never
         ' negative.
         Dim byteData(count - 1) As Byte
-        Dim bytes = encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
+        encoder.GetBytes(data, 0, data.Length, byteData, 0, True)
 
         postVideo = postIt(byteData)
     End Function
