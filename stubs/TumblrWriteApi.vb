@@ -33,15 +33,15 @@ Module TumblrWriteApi
 
     ''' <summary>Returns the status code for a request, and sets reply to the body to send.</summary>
     Private Function answer(ByVal request As HttpListenerRequest, ByVal email As String, ByVal password As String, ByRef reply As String) As Integer
-        If request.HttpMethod <> "POST" OrElse request.Url.AbsolutePath <> "/api/write" Then Return 404
+        If request.HttpMethod <> "POST" OrElse request.Url.AbsolutePath <> "/api/write" Then Return HttpStatusCode.NotFound
         Dim stream As New MemoryStream
         request.InputStream.CopyTo(stream)
         Dim body() As Byte = stream.ToArray()
         Dim form As NameValueCollection = HttpUtility.ParseQueryString(Encoding.UTF8.GetString(body), Encoding.UTF8)
-        If form("email") <> email OrElse form("password") <> password Then Return 403
-        If accountActions.Contains(form("action")) Then Return 200
+        If form("email") <> email OrElse form("password") <> password Then Return HttpStatusCode.Forbidden
+        If accountActions.Contains(form("action")) Then Return HttpStatusCode.OK
         Dim keys() As String = Nothing
-        If Not required.TryGetValue(If(form("type"), ""), keys) OrElse Not keys.Any(Function(key) form(key) <> "") Then Return 400
+        If Not required.TryGetValue(If(form("type"), ""), keys) OrElse Not keys.Any(Function(key) form(key) <> "") Then Return HttpStatusCode.BadRequest
 
         lastId += 1
         Dim line As String = String.Format("post {0} type={1} group={2} private={3} date={4} tags={5}",
@@ -56,7 +56,7 @@ Module TumblrWriteApi
         Next
         Console.WriteLine(line)
         reply = lastId.ToString()
-        Return 201
+        Return HttpStatusCode.Created
     End Function
 
     ''' <summary>Quotes a value and writes its line breaks as \r and \n, so a post stays on one line.</summary>

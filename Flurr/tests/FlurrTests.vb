@@ -40,7 +40,7 @@ Public Class FlurrTests
     <InlineData("check-audio")>
     <InlineData("check-vimeo")>
     Public Sub accountActionSendsActionEmailPasswordAndGenerator(ByVal action As String)
-        server.status = 200
+        server.status = HttpStatusCode.OK
         Dim account As tumblrAccount = signIn(New tumblrAccount)
         Dim status As tumblrStatus
         Select Case action
@@ -48,7 +48,7 @@ Public Class FlurrTests
             Case "check-audio" : status = New tumblrCheckAudio().checkAudio(account)
             Case Else : status = New tumblrCheckVimeo().checkVimeo(account)
         End Select
-        Assert.Equal(200, status.code)
+        Assert.Equal(Of Integer)(tumblrStatus.codes.ok, status.code)
         Assert.Equal(action, sentPost(Nothing)("action"))
     End Sub
 
@@ -58,7 +58,7 @@ Public Class FlurrTests
         text.title = "Hello World"
         text.body = "Fish & chips," & vbCrLf & "100% é"
         Dim status As tumblrStatus = New tumblrPostText().postText(text)
-        Assert.Equal(201, status.code)
+        Assert.Equal(Of Integer)(tumblrStatus.codes.created, status.code)
         Dim fields As NameValueCollection = sentPost("regular")
         Assert.Equal("Hello World", fields("title"))
         Assert.Equal("Fish & chips,100% é", fields("body"))
@@ -70,7 +70,7 @@ Public Class FlurrTests
         photo.source = "http://example.com/a b.png?x=1&y=2"
         photo.caption = "Sea & sky"
         photo.link = "http://example.com/?a=1&b=2"
-        Assert.Equal(201, New tumblrPostPhoto().postPhoto(photo).code)
+        Assert.Equal(Of Integer)(tumblrStatus.codes.created, New tumblrPostPhoto().postPhoto(photo).code)
         Dim fields As NameValueCollection = sentPost("photo")
         Assert.Equal("http://example.com/a b.png?x=1&y=2", fields("source"))
         Assert.Equal("Sea & sky", fields("caption"))
@@ -89,7 +89,7 @@ Public Class FlurrTests
             File.WriteAllBytes(path, bytes)
             Dim photo As tumblrPhotoPost = signIn(New tumblrPhotoPost)
             photo.data = path
-            Assert.Equal(201, New tumblrPostPhoto().postPhoto(photo).code)
+            Assert.Equal(Of Integer)(tumblrStatus.codes.created, New tumblrPostPhoto().postPhoto(photo).code)
         Finally
             File.Delete(path)
         End Try
@@ -102,7 +102,7 @@ Public Class FlurrTests
         Dim quote As tumblrQuotePost = signIn(New tumblrQuotePost)
         quote.quote = "To be + not to be"
         quote.source = "Hamlet & co"
-        Assert.Equal(201, New tumblrPostQuote().postQuote(quote).code)
+        Assert.Equal(Of Integer)(tumblrStatus.codes.created, New tumblrPostQuote().postQuote(quote).code)
         Dim fields As NameValueCollection = sentPost("quote")
         Assert.Equal("To be + not to be", fields("quote"))
         Assert.Equal("Hamlet & co", fields("source"))
@@ -114,7 +114,7 @@ Public Class FlurrTests
         link.title = "Tea & cake"
         link.url = "http://example.com/?a=1&b=2"
         link.description = "A good place"
-        Assert.Equal(201, New tumblrPostLink().postLink(link).code)
+        Assert.Equal(Of Integer)(tumblrStatus.codes.created, New tumblrPostLink().postLink(link).code)
         Dim fields As NameValueCollection = sentPost("link")
         Assert.Equal("Tea & cake", fields("name"))
         Assert.Equal("http://example.com/?a=1&b=2", fields("url"))
@@ -126,7 +126,7 @@ Public Class FlurrTests
         Dim chat As tumblrChatPost = signIn(New tumblrChatPost)
         chat.title = "At lunch"
         chat.conversation = "Ann: tea & cake?" & vbCrLf & "Bob: yes"
-        Assert.Equal(201, New tumblrPostChat().postChat(chat).code)
+        Assert.Equal(Of Integer)(tumblrStatus.codes.created, New tumblrPostChat().postChat(chat).code)
         Dim fields As NameValueCollection = sentPost("conversation")
         Assert.Equal("At lunch", fields("title"))
         Assert.Equal("Ann: tea & cake?" & vbCrLf & "Bob: yes", fields("conversation"))
@@ -137,7 +137,7 @@ Public Class FlurrTests
         Dim video As tumblrVideoPost = signIn(New tumblrVideoPost)
         video.embed = "<iframe src=""http://example.com/v?a=1&b=2""></iframe>"
         video.caption = "Cats & dogs"
-        Assert.Equal(201, New tumblrPostVideo().postVideo(video).code)
+        Assert.Equal(Of Integer)(tumblrStatus.codes.created, New tumblrPostVideo().postVideo(video).code)
         Dim fields As NameValueCollection = sentPost("video")
         Assert.Equal("<iframe src=""http://example.com/v?a=1&b=2""></iframe>", fields("embed"))
         Assert.Equal("Cats & dogs", fields("caption"))
@@ -148,7 +148,7 @@ Public Class FlurrTests
         Dim audio As tumblrAudioPost = signIn(New tumblrAudioPost)
         audio.externalURL = "http://example.com/song.mp3?id=7&k=2"
         audio.caption = "Rock & roll"
-        Assert.Equal(201, New tumblrPostAudio().postudio(audio).code)
+        Assert.Equal(Of Integer)(tumblrStatus.codes.created, New tumblrPostAudio().postudio(audio).code)
         Dim fields As NameValueCollection = sentPost("audio")
         Assert.Equal("http://example.com/song.mp3?id=7&k=2", fields("embed"))
         Assert.Equal("Rock & roll", fields("caption"))
@@ -180,7 +180,7 @@ Public Class FlurrTests
             Global.Flurr.My.Settings("apiURL") = "http://api.flurr.test/api/write"
             Dim text As tumblrTextPost = signIn(New tumblrTextPost)
             text.title = "Via proxy"
-            Assert.Equal(201, New tumblrPostText().postText(text).code)
+            Assert.Equal(Of Integer)(tumblrStatus.codes.created, New tumblrPostText().postText(text).code)
             Dim request As FormRequest = Assert.Single(proxy.requests)
             Assert.Equal("POST http://api.flurr.test/api/write HTTP/1.1", request.line)
             Assert.Equal("Basic " & Convert.ToBase64String(Encoding.UTF8.GetBytes("proxyuser:proxy pass")), request.headers("Proxy-Authorization"))
@@ -203,7 +203,7 @@ Public Class FlurrTests
 
     <Fact>
     Public Sub forbiddenLeavesCodeZeroWithTheErrorAndStillRaisesTheEvent()
-        server.status = 403
+        server.status = HttpStatusCode.Forbidden
         Dim poster As New tumblrPostText
         Dim message As String = Nothing
         AddHandler poster.tumblrEvent, Sub(sender, e) message = e.strMessage

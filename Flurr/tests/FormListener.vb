@@ -21,7 +21,7 @@ Friend Class FormListener
     Private Shared ReadOnly latin1 As Encoding = Encoding.GetEncoding(28591)
     Private ReadOnly tcp As New Sockets.TcpListener(IPAddress.Loopback, 0)
     Public ReadOnly port As Integer
-    Public status As Integer = 201
+    Public status As Integer = HttpStatusCode.Created
     Public asProxy As Boolean
     Public ReadOnly requests As New List(Of FormRequest)
 
